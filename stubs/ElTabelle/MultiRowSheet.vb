@@ -38,7 +38,19 @@ Namespace GrapeCity.Win.ElTabelle
         Public Cancel As Boolean
     End Class
 
+    <System.ComponentModel.TypeConverter(GetType(TemplateDataConverter))>
     Public Class TemplateData
+        Public Text As String
+    End Class
+
+    Public Class TemplateDataConverter
+        Inherits System.ComponentModel.TypeConverter
+        Public Overrides Function CanConvertFrom(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal sourceType As Type) As Boolean
+            Return sourceType Is GetType(String)
+        End Function
+        Public Overrides Function ConvertFrom(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal culture As Globalization.CultureInfo, ByVal value As Object) As Object
+            Return New TemplateData With {.Text = CStr(value)}
+        End Function
     End Class
 
     Public Class MultiRowSheet
