@@ -158,6 +158,7 @@ Public Class frmMT0201
         Call subMF_Index_Get_Siire(Nothing)
 
         Call subTANTO_Get(False)
+        Me.CntHP.mcntHP_NAME(1) = gstrName
         Me.CntHP.mcntHP_NAME(8) = glngIni担当者.ToString
         ' Repeats until a positive operator code is in the header. Each failed check reopens the
         ' operator search through fnc検索ByMasterGet(-14).

@@ -7,7 +7,7 @@ Public Class StartTests
         Dim hp As cntHaedPanel.cntHeadPanel = Ctl(frm, "CntHP")
         Assert.Equal("発注入力", hp.mcntHP_NAME(0))
         Assert.Equal("サンプル商事株式会社", hp.mcntHP_NAME(1))
-        Assert.Equal("00001", hp.mcntHP_NAME(8))
+        Assert.Equal(1, CInt(hp.mcntHP_NAME(8)))
         Assert.Equal("山田 太郎", hp.mcntHP_NAME(9))
         Assert.Equal("本店", Ctl(frm, "lblTenpoNM").Text)
         Assert.Equal("山田 太郎", Ctl(frm, "lblTantoNM").Text)

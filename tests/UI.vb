@@ -30,10 +30,26 @@ Public Module UI
         Return frm.Controls.Find(strName, True)(0)
     End Function
 
-    ''' <summary>Keys as SendKeys writes them, sent to the focused control, then the events run.</summary>
+    ''' <summary>
+    ''' Keys as SendKeys writes them ("12{ENTER}", "+{F1}" for Shift+F1), typed by xdotool as real X
+    ''' key events into the topmost window of the program (Xvfb has no window manager to focus it).
+    ''' </summary>
     Public Sub Press(ByVal strKeys As String)
-        SendKeys.SendWait(strKeys)
-        Pump(100)
+        Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+        If frm Is Nothing Then frm = Application.OpenForms.Cast(Of Form).Last(Function(f) f.Visible)
+        Dim strArgs As String = "windowfocus --sync " & frm.Handle.ToInt64()
+        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(strKeys, "(\+?)(?:\{(\w+)\}|(.))")
+            Dim strKey As String = m.Groups(2).Value
+            Dim intI As Integer = Array.IndexOf({"ENTER", "HOME", "LEFT", "RIGHT", "UP", "DOWN", "ADD", "ESC", "TAB", "BS", "END"}, strKey)
+            Dim strName As String = If(strKey = "", "U" & AscW(m.Groups(3).Value).ToString("X4"),
+                If(intI < 0, strKey, {"Return", "Home", "Left", "Right", "Up", "Down", "KP_Add", "Escape", "Tab", "BackSpace", "End"}(intI)))
+            strArgs &= " key " & If(m.Groups(1).Value = "", "", "shift+") & strName
+        Next
+        Dim prc As Process = Process.Start(New ProcessStartInfo("xdotool", strArgs) With {.UseShellExecute = False})
+        Do Until prc.HasExited
+            Pump(10)
+        Loop
+        Pump(150)
     End Sub
 
     Public Sub Pump(ByVal intMs As Integer)
