@@ -45,6 +45,16 @@ Public Module UI
                 If(intI < 0, strKey, {"Return", "Home", "Left", "Right", "Up", "Down", "KP_Add", "Escape", "Tab", "BackSpace", "End"}(intI)))
             strArgs &= " key " & If(m.Groups(1).Value = "", "", "shift+") & strName
         Next
+        Call subXdotool(strArgs)
+    End Sub
+
+    ''' <summary>A left click by xdotool at a point of a control.</summary>
+    Public Sub Click(ByVal ctl As Control, ByVal pnt As Point)
+        pnt = ctl.PointToScreen(pnt)
+        Call subXdotool("mousemove --sync " & pnt.X & " " & pnt.Y & " click 1")
+    End Sub
+
+    Private Sub subXdotool(ByVal strArgs As String)
         Dim prc As Process = Process.Start(New ProcessStartInfo("xdotool", strArgs) With {.UseShellExecute = False})
         Do Until prc.HasExited
             Pump(10)
