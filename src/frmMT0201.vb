@@ -1539,7 +1539,7 @@ Public Class frmMT0201
         decTaKei = 0
         strNyuuka = ""
 
-        ' Row indexes from gintMaxGYO up are refused and the row is removed.
+        ' Row indexes from gintMaxGYO up are refused and the typed value is cleared.
         If gintMaxGYO <= intMRow Then     'データの存在しないケースでtxtTenpoにて入力を終える
             strMsg = "登録は最大 " & gintMaxGYO & "行までです。  追加出来ません。"
             Call MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
