@@ -16,4 +16,17 @@ Public Class StartTests
         Assert.Equal(ConnectionState.Closed, gobjCommDB.mcnnMate.State)
     End Sub
 
+    ''' <summary>J1: a caller that hands in its own open connection keeps it open after the form closes.</summary>
+    <Fact>
+    Public Sub J1_CallersOpenConnection_StaysOpen()
+        Dim objCommDB As New clsCommDB.mclsCommDB
+        objCommDB.mcnnMate.Open()
+        Dim frm As New frmMT0201(objCommDB)
+        frm.Show()
+        UI.WaitFor(Function() Ctl(frm, "pnlKey").Enabled)
+        frm.Close()
+        Assert.Equal(ConnectionState.Open, objCommDB.mcnnMate.State)
+        objCommDB.mcnnMate.Close()
+    End Sub
+
 End Class
