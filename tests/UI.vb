@@ -51,7 +51,7 @@ Public Module UI
     ''' <summary>A left click by xdotool at a point of a control.</summary>
     Public Sub Click(ByVal ctl As Control, ByVal pnt As Point)
         pnt = ctl.PointToScreen(pnt)
-        Call subXdotool("mousemove --sync " & pnt.X & " " & pnt.Y & " click 1")
+        Call subXdotool("mousemove " & pnt.X + 1 & " " & pnt.Y & " mousemove --sync " & pnt.X & " " & pnt.Y & " click 1")
     End Sub
 
     Private Sub subXdotool(ByVal strArgs As String)
