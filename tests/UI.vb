@@ -37,6 +37,8 @@ Public Module UI
     Public Sub Press(ByVal strKeys As String)
         Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
         If frm Is Nothing Then frm = Application.OpenForms.Cast(Of Form).Last(Function(f) f.Visible)
+        ' As a window manager does on activating a window, its last active control takes the focus back.
+        If Not frm.ContainsFocus AndAlso frm.ActiveControl IsNot Nothing Then frm.ActiveControl.Focus()
         Dim strArgs As String = "windowfocus --sync " & frm.Handle.ToInt64()
         For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(strKeys, "(\+?)(?:\{(\w+)\}|(.))")
             Dim strKey As String = m.Groups(2).Value
