@@ -11,6 +11,8 @@ Public Class mclsCommDB
     Public mcnnMate As MySqlConnection
     Public Xml初期設定 As Xml初期設定Data
     Public gintSYS_TYPE As Integer
+    ''' <summary>The open transaction that fncGetTable and fncExecute run in, else Nothing.</summary>
+    Public mtrnMate As MySqlTransaction
 
     ''' <summary>XmlSerializer reads and writes these public fields as the elements of the file.</summary>
     Public Class Xml初期設定Data
@@ -67,8 +69,6 @@ Public Class mclsCommDB
     End Function
 
     ''' <summary>The command for strSQL on mcnnMate, inside mtrnMate when a transaction is open.</summary>
-    Public mtrnMate As MySqlTransaction
-
     Private Function fncCommand(ByVal strSQL As String, ByVal objParam() As Object) As MySqlCommand
         Dim cmd As New MySqlCommand(strSQL, mcnnMate, mtrnMate)
         For intI As Integer = 0 To objParam.Length - 1
