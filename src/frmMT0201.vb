@@ -1211,7 +1211,7 @@ Public Class frmMT0201
 
     Private Sub cboTenpo_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTenpo.DropDownClosed
 
-        cboTenpo.Width -= lblTenpoNM.Width
+        cboTenpo.Width = lblTenpoNM.Left - cboTenpo.Left
         txtTanto.Focus()
 
     End Sub
@@ -1223,7 +1223,7 @@ Public Class frmMT0201
         txtTenpo.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex).Item("CD").ToString
         lblTenpoNM.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex).Item("NM").ToString
 
-        cboTenpo.Width -= lblTenpoNM.Width
+        cboTenpo.Width = lblTenpoNM.Left - cboTenpo.Left
         txtTanto.Focus()
 
     End Sub
@@ -1236,7 +1236,7 @@ Public Class frmMT0201
 
     Private Sub cboTanto_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTanto.DropDownClosed
 
-        cboTanto.Width -= lblTantoNM.Width
+        cboTanto.Width = lblTantoNM.Left - cboTanto.Left
         If txtHDate.Visible Then txtHDate.Focus() Else txtTanto.Focus()
 
     End Sub
@@ -1248,7 +1248,7 @@ Public Class frmMT0201
         txtTanto.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("CD").ToString
         lblTantoNM.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("NM").ToString
 
-        cboTanto.Width -= lblTantoNM.Width
+        cboTanto.Width = lblTantoNM.Left - cboTanto.Left
         If txtHDate.Visible Then txtHDate.Focus() Else txtTanto.Focus()
 
     End Sub

@@ -43,8 +43,9 @@ Public Class GridTests
         frm.Close()
     End Sub
 
-    ''' <summary>Right in the code cell jumps to the quantity; a click on the delete box ticks it once
-    ''' (the grid does not toggle it too) and drops the line from the totals.</summary>
+    ''' <summary>Right in the code cell jumps to the quantity; a quantity emptied by Backspace counts 0;
+    ''' a click on the delete box ticks it once (the grid does not toggle it too) and drops the line
+    ''' from the totals.</summary>
     <Fact>
     Public Sub J5_TickDelete_DropsLineFromTotalsOnce()
         Dim mrs As MultiRowSheet = Nothing
@@ -52,6 +53,10 @@ Public Class GridTests
         UI.Press("{LEFT}{RIGHT}")
         Assert.Equal("KOSU", mrs.ActiveCellKey)
         UI.Press("5{ENTER}")
+        Assert.Equal("5", Ctl(frm, "lblTkosu").Text)
+        UI.Press("{LEFT}{BS}{ENTER}")
+        Assert.Equal("0", Ctl(frm, "lblTkosu").Text)
+        UI.Press("{LEFT}5{ENTER}")
         Assert.Equal("5", Ctl(frm, "lblTkosu").Text)
         Dim grd As DataGridView = mrs.Controls(0)
         Dim rct As Rectangle = grd.GetCellDisplayRectangle(12, 0, False)

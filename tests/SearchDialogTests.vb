@@ -32,7 +32,8 @@ Public Class SearchDialogTests
         frm.Close()
     End Sub
 
-    ''' <summary>J3: a store picked from the combo's list fills code and name.</summary>
+    ''' <summary>J3: a store picked from the combo's list fills code and name; the combo opens again
+    ''' for a second pick.</summary>
     <Fact>
     Public Sub J3_StoreFromCombo_FillsCodeAndName()
         Dim frm As frmMT0201 = UI.Start()
@@ -41,6 +42,10 @@ Public Class SearchDialogTests
         UI.Click(cbo, New Point(10, cbo.Height + cbo.Height * 3 \ 2))
         Assert.Equal("2", Ctl(frm, "txtTenpo").Text)
         Assert.Equal("駅前店", Ctl(frm, "lblTenpoNM").Text)
+        UI.Click(cbo, New Point(cbo.Width \ 2, cbo.Height \ 2))
+        UI.Click(cbo, New Point(10, cbo.Height + CType(cbo, ComboBox).ItemHeight * 5 \ 2))
+        Assert.Equal("3", Ctl(frm, "txtTenpo").Text)
+        Assert.Equal("港町店", Ctl(frm, "lblTenpoNM").Text)
         frm.Close()
     End Sub
 

@@ -61,7 +61,8 @@ Namespace GrapeCity.Win.ElTabelle
         End Function
     End Class
 
-    ''' <summary>A cell: Value as set (a check box 0/1); Text is the value as a string ("" when empty).</summary>
+    ''' <summary>A cell: Value as set (a check box 0/1); Text is the value as a string ("" when empty,
+    ''' "0" in a number cell that holds no number, such as a lone "-").</summary>
     Public Class MCell
         Friend mCell As DataGridViewCell
         Public Property Value As Object
@@ -76,6 +77,7 @@ Namespace GrapeCity.Win.ElTabelle
         End Property
         Public Property Text As String
             Get
+                If CStr(mCell.OwningColumn.Tag).Contains("N") AndAlso Not IsNumeric(mCell.Value) Then Return "0"
                 Return If(mCell.Value Is Nothing, "", CStr(mCell.Value))
             End Get
             Set(ByVal value As String)
@@ -369,7 +371,8 @@ Namespace GrapeCity.Win.ElTabelle
         End Sub
 
         ' The form's KeyPress runs first (it may refuse a character); then the character goes into the
-        ' active cell: digits, - and . only in a number cell; Backspace takes the last one off.
+        ' active cell: digits, - and . only in a number cell; Backspace takes the last one off (a number
+        ' cell so emptied holds 0, and the next key starts afresh).
         Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
             MyBase.OnKeyPress(e)
             If e.Handled OrElse mintCol < 0 OrElse menmEditType = EditType.ReadOnly Then Return
@@ -384,8 +387,8 @@ Namespace GrapeCity.Win.ElTabelle
             Else
                 strText &= e.KeyChar
             End If
-            cell.Value = strText
-            mblnFresh = False
+            mblnFresh = strFlag.Contains("N") AndAlso strText = ""
+            cell.Value = If(mblnFresh, CObj(0), strText)
             e.Handled = True
             subShow()
         End Sub
