@@ -62,7 +62,7 @@ Namespace GrapeCity.Win.ElTabelle
     End Class
 
     ''' <summary>A cell: Value as set (a check box 0/1); Text is the value as a string ("" when empty,
-    ''' "0" in a number cell that holds no number, such as a lone "-").</summary>
+    ''' "0" in a number cell that holds no number: emptied by Backspace, or a lone "-").</summary>
     Public Class MCell
         Friend mCell As DataGridViewCell
         Public Property Value As Object
@@ -372,7 +372,7 @@ Namespace GrapeCity.Win.ElTabelle
 
         ' The form's KeyPress runs first (it may refuse a character); then the character goes into the
         ' active cell: digits, - and . only in a number cell; Backspace takes the last one off (a number
-        ' cell so emptied holds 0, and the next key starts afresh).
+        ' cell so emptied reads 0, see MCell.Text).
         Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
             MyBase.OnKeyPress(e)
             If e.Handled OrElse mintCol < 0 OrElse menmEditType = EditType.ReadOnly Then Return
@@ -387,8 +387,8 @@ Namespace GrapeCity.Win.ElTabelle
             Else
                 strText &= e.KeyChar
             End If
-            mblnFresh = strFlag.Contains("N") AndAlso strText = ""
-            cell.Value = If(mblnFresh, CObj(0), strText)
+            cell.Value = strText
+            mblnFresh = False
             e.Handled = True
             subShow()
         End Sub
