@@ -357,9 +357,9 @@ Public Class frmMT0201
                     frm担当者 = New FrmPassWard.frmPassW
                     frm担当者.ShowDialog()
                 End If
-                ' Change and delete need a Yes from the password dialog only when gintIni伝票変更Pass
-                ' is above 0.
-                If 0 = gintIni伝票変更Pass OrElse frm担当者.DialogResult = DialogResult.Yes Then
+                ' When gintIni伝票変更Pass is above 0, change and delete need it typed in the password
+                ' dialog.
+                If 0 = gintIni伝票変更Pass OrElse (frm担当者.DialogResult = DialogResult.Yes AndAlso frm担当者.mintPassWord = gintIni伝票変更Pass) Then
                     genmMode = 処理Mode.変更
                     Call sub処理区分画面設定(genmMode)
                     mblnFkeyUse(F検索) = True    '検索
@@ -377,7 +377,7 @@ Public Class frmMT0201
                     frm担当者 = New FrmPassWard.frmPassW
                     frm担当者.ShowDialog()
                 End If
-                If 0 = gintIni伝票変更Pass OrElse frm担当者.DialogResult = DialogResult.Yes Then
+                If 0 = gintIni伝票変更Pass OrElse (frm担当者.DialogResult = DialogResult.Yes AndAlso frm担当者.mintPassWord = gintIni伝票変更Pass) Then
                     genmMode = 処理Mode.削除
                     Call sub処理区分画面設定(genmMode)
                     mblnFkeyUse(F検索) = True    '検索
@@ -388,7 +388,11 @@ Public Class frmMT0201
                 End If
             Case F検索
                 If genmMode = 処理Mode.変更 Or genmMode = 処理Mode.削除 Then
-                    If fnc検索_FrmDENP_GET(intSEQ) Then
+                    ' A slip read after added lines would take the place of the first of them in
+                    ' gudtMeisai, so it is refused until they are stored.
+                    If gintReadMax < mrsMEISAI.MaxMRows - 1 Then
+                        Call MessageBox.Show("行を追加した後は伝票を選択できません。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    ElseIf fnc検索_FrmDENP_GET(intSEQ) Then
                         If fncGet_1伝票(intSEQ) Then
                             Call sub表示_1伝票()
                         End If
@@ -401,6 +405,11 @@ Public Class frmMT0201
                 If mblnDoubleAction Then       'エンターキーで実行された場合にTrueになる
                     Exit Sub
                 End If
+                ' The cell being typed in is taken into its line first, as leaving it would be. A
+                ' refused value stops the run.
+                Dim e実行 As New GrapeCity.Win.ElTabelle.MLeaveCellEventArgs
+                If Me.ActiveControl Is mrsMEISAI AndAlso mrsMEISAI.ActiveMRowIndex + 1 < mrsMEISAI.MaxMRows Then Call mrsMEISAI_LeaveCell(mrsMEISAI, e実行)
+                If e実行.Cancel Then Exit Sub
                 If fnc実行処理(genmMode) Then
                     ' After a successful run, the completion message is kept through the next
                     ' header focus (see HeddaControl_GotFocus), and the screen is reset for the
@@ -563,6 +572,9 @@ Public Class frmMT0201
                             Dim strMsg As String = "パスワードが違います。担当者入力できません"
                             Call MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             mblnERR_On = True
+                            ' The header goes back to the operator signed in, so a cancelled search
+                            ' leaves no unchecked code there.
+                            CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
                             Call fnc検索ByMasterGet(lngNoData)
                         End If
 

@@ -25,16 +25,17 @@ Public Class OrderTests
         Return frm
     End Function
 
-    ''' <summary>J5: F12 stores the line not ticked, with its quantity and prices, and resets the screen.</summary>
+    ''' <summary>J5: F12 stores the line not ticked, with its quantity (typed last, without Enter) and prices,
+    ''' and resets the screen.</summary>
     <Fact>
     Public Sub J5_F12_StoresLinesNotTicked()
         Dim frm As frmMT0201 = fncNewOrder()
-        UI.Press("{F12}")
+        UI.Press("{UP}{LEFT}{LEFT}{LEFT}{LEFT}{LEFT}6{F12}")
         Assert.Contains("新規登録処理", UI.Messages.Single())
         Assert.Contains("で新規登録しました。", CType(Ctl(frm, "CntFP"), cntFkeyPanel.cntFkeyPanel).mcntFPstrMsg)
         Dim dtb As DataTable = fncHACF("AND SEQ > 2")
         Assert.Equal(1, dtb.Rows.Count)
-        Assert.Equal({4901234567894D, 5D, 200D, 300D}, dtb.Rows(0).ItemArray.Skip(1).Select(Function(o) CDec(o)))
+        Assert.Equal({4901234567894D, 6D, 200D, 300D}, dtb.Rows(0).ItemArray.Skip(1).Select(Function(o) CDec(o)))
         Assert.Equal(0, CType(Ctl(frm, "mrsMEISAI"), GrapeCity.Win.ElTabelle.MultiRowSheet).MaxMRows)
         frm.Close()
     End Sub
@@ -51,18 +52,23 @@ Public Class OrderTests
         frm.Close()
     End Sub
 
-    ''' <summary>J10 and J11: slip 1 loaded by F7/F11 is changed and a line added; then it is loaded by F8/F11 and deleted.</summary>
+    ''' <summary>J10 and J11: slip 1 loaded by F7/F11 is changed and a line added (after which F11 is refused);
+    ''' then it is loaded by F8/F11 and deleted.</summary>
     <Fact>
     Public Sub J10_J11_ChangeThenDelete()
         Dim frm As frmMT0201 = UI.Start()
         UI.OnDialog = Sub(f) UI.Press("{ENTER}")
         UI.Press("{F7}{F11}")
-        UI.Press("{RIGHT}7{ENTER}{DOWN}{LEFT}{LEFT}4901234567917{ENTER}{F12}")
+        UI.OnDialog = Sub(f) UI.Press("{DOWN}{ENTER}")
+        UI.Press("{RIGHT}7{ENTER}{DOWN}{LEFT}{LEFT}4901234567917{ENTER}{F11}")
+        Assert.Equal("行を追加した後は伝票を選択できません。", UI.Messages(0))
+        UI.Press("{F12}")
         Assert.Contains("を変更登録しました。", CType(Ctl(frm, "CntFP"), cntFkeyPanel.cntFkeyPanel).mcntFPstrMsg)
         Dim dtb As DataTable = fncHACF("")
         Assert.Equal(7D, CDec(dtb.Rows(0)("KOSU")))
         Assert.Equal(4901234567917L, CLng(dtb.Rows.Cast(Of DataRow).Last()("JAN")))
 
+        UI.OnDialog = Sub(f) UI.Press("{ENTER}")
         UI.Press("{F8}{F11}")
         Assert.Equal(GrapeCity.Win.ElTabelle.EditType.ReadOnly, CType(Ctl(frm, "mrsMEISAI"), GrapeCity.Win.ElTabelle.MultiRowSheet).EditType)
         UI.Press("{F12}")

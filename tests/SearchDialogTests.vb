@@ -62,12 +62,15 @@ Public Class SearchDialogTests
         frm.Close()
     End Sub
 
-    ''' <summary>J10: with a slip-change password F7 asks for it; cancelled it stays in new mode.</summary>
+    ''' <summary>J10: with a slip-change password F7 asks for it; cancelled or wrong it stays in new mode.</summary>
     <Fact>
     Public Sub J10_F7WithPassword_CancelStaysNew_OkChanges()
         Dim frm As frmMT0201 = UI.Start()
         gintIni伝票変更Pass = 5
         UI.OnDialog = Sub(dlg) UI.Press("{ESC}")
+        UI.Press("{F7}")
+        Assert.Equal(処理Mode.新規, genmMode)
+        UI.OnDialog = Sub(dlg) UI.Press("4{ENTER}")
         UI.Press("{F7}")
         Assert.Equal(処理Mode.新規, genmMode)
         UI.OnDialog = Sub(dlg) UI.Press("5{ENTER}")
@@ -76,7 +79,8 @@ Public Class SearchDialogTests
         frm.Close()
     End Sub
 
-    ''' <summary>J2: Shift+F1 lists the staff; a wrong password says so and reopens the search, the right one signs in.</summary>
+    ''' <summary>J2: Shift+F1 lists the staff; a wrong password says so and reopens the search (cancelled, the
+    ''' operator stays), the right one signs in.</summary>
     <Fact>
     Public Sub J2_ShiftF1_WrongPasswordReopens_RightOneSignsIn()
         Dim strIni As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "初期設定.xml")
@@ -84,19 +88,25 @@ Public Class SearchDialogTests
         Try
             Dim frm As frmMT0201 = UI.Start()
             Dim lstRows As New List(Of String)
-            Dim lstPass As New Queue(Of String)({"1111", "1234"})
+            Dim lstPass As New Queue(Of String)({"1111", "1111", "1234"})
+            Dim lstPick As New Queue(Of String)({"42", "", "42", "42"})
             UI.OnDialog = Sub(dlg)
                               If TypeOf dlg Is FrmPassWard.frmPassW Then
                                   UI.Press(lstPass.Dequeue() & "{ENTER}")
+                              ElseIf lstPick.Peek() = "" Then
+                                  lstPick.Dequeue()
+                                  dlg.DialogResult = DialogResult.Cancel
                               Else
                                   lstRows.Add(fncRows(dlg))
-                                  subPick(dlg, "42")
+                                  subPick(dlg, lstPick.Dequeue())
                               End If
                           End Sub
             UI.Press("+{F1}")
-            Assert.Equal({"1 山田 太郎|7 佐藤 次郎|42 鈴木 花子", "1 山田 太郎|7 佐藤 次郎|42 鈴木 花子"}, lstRows)
-            Assert.Equal({"パスワードが違います。担当者入力できません"}, UI.Messages)
             Dim hp As cntHaedPanel.cntHeadPanel = Ctl(frm, "CntHP")
+            Assert.Equal("00001", hp.mcntHP_NAME(8))
+            UI.Press("+{F1}")
+            Assert.Equal(Enumerable.Repeat("1 山田 太郎|7 佐藤 次郎|42 鈴木 花子", 3), lstRows)
+            Assert.Equal(Enumerable.Repeat("パスワードが違います。担当者入力できません", 2), UI.Messages)
             Assert.Equal("00042", hp.mcntHP_NAME(8))
             Assert.Equal("鈴木 花子", hp.mcntHP_NAME(9))
             frm.Close()
