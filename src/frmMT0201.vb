@@ -230,13 +230,13 @@ Public Class frmMT0201
 
             End With
 
-            mblnFkeyUse(1) = True      '終了
-            mblnFkeyUse(3) = True      '中止
-            mblnFkeyUse(6) = True      '新規
-            mblnFkeyUse(7) = True      '変更
-            mblnFkeyUse(8) = True      '削除
+            mblnFkeyUse(F終了) = True      '終了
+            mblnFkeyUse(F中止) = True      '中止
+            mblnFkeyUse(F新規) = True      '新規
+            mblnFkeyUse(F変更) = True      '変更
+            mblnFkeyUse(F削除) = True      '削除
 
-            mblnFkeyUse(9) = False      '印刷
+            mblnFkeyUse(F印刷) = False      '印刷
 
             If genmMode = 処理Mode.新規 Then
                 mblnFkeyUse(F検索) = False     '検索
@@ -454,9 +454,9 @@ Public Class frmMT0201
 
         ' Only the three key-field lines are rebuilt. Title, printer and the other XML fields are
         ' written back as last read.
-        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目Data(2))
-        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目Data(3))
-        mXml画面定義.Xml発注日付 = fncMake1Line(gudt項目Data(4))
+        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目Data(KeyCtrl.店舗))
+        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目Data(KeyCtrl.担当者))
+        mXml画面定義.Xml発注日付 = fncMake1Line(gudt項目Data(KeyCtrl.発注日付))
 
         objXmlSerial.Serialize(objSW, mXml画面定義)
         objSW.Close()
@@ -499,12 +499,12 @@ Public Class frmMT0201
     Private Sub sub処理区分Fkey設定(ByVal enmMode As 処理Mode)
         Select Case enmMode
             Case 処理Mode.新規
-                mblnFkeyUse(1) = False      '終了
-                mblnFkeyUse(3) = True      '中止
-                mblnFkeyUse(6) = False      '新規
-                mblnFkeyUse(7) = False      '変更
-                mblnFkeyUse(8) = False      '削除
-                mblnFkeyUse(9) = False      '印刷
+                mblnFkeyUse(F終了) = False      '終了
+                mblnFkeyUse(F中止) = True      '中止
+                mblnFkeyUse(F新規) = False      '新規
+                mblnFkeyUse(F変更) = False      '変更
+                mblnFkeyUse(F削除) = False      '削除
+                mblnFkeyUse(F印刷) = False      '印刷
                 mblnFkeyUse(F検索) = False     '検索
                 mblnFkeyUse(F実行) = True      '実行
                 mblnFkeyUse(F担当) = False      '担当
@@ -513,12 +513,12 @@ Public Class frmMT0201
             ' While a slip is being entered, new, change, delete, exit and settings are off. F3 is
             ' the only way back without executing.
             Case 処理Mode.変更, 処理Mode.削除
-                mblnFkeyUse(1) = False      '終了
-                mblnFkeyUse(3) = True      '中止
-                mblnFkeyUse(6) = False      '新規
-                mblnFkeyUse(7) = False      '変更
-                mblnFkeyUse(8) = False      '削除
-                mblnFkeyUse(9) = False      '印刷
+                mblnFkeyUse(F終了) = False      '終了
+                mblnFkeyUse(F中止) = True      '中止
+                mblnFkeyUse(F新規) = False      '新規
+                mblnFkeyUse(F変更) = False      '変更
+                mblnFkeyUse(F削除) = False      '削除
+                mblnFkeyUse(F印刷) = False      '印刷
                 mblnFkeyUse(F検索) = True      '検索
                 mblnFkeyUse(F実行) = True      '実行
                 mblnFkeyUse(F担当) = False      '担当
@@ -769,47 +769,47 @@ Public Class frmMT0201
             .mcntFP_Init()
 
             .mcntFPintF_FUNC(0) = True
-            .mcntFPintF_FUNC(1) = True      '終了
-            .mcntFPstrL_NAME(1) = "F1"
-            .mcntFPstrB_NAME(1) = "終了"
-            .mcntFPcolBColor(1) = Color.LightCoral
-            .mcntFPcolFColor(1) = Color.Black
+            .mcntFPintF_FUNC(F終了) = True      '終了
+            .mcntFPstrL_NAME(F終了) = "F1"
+            .mcntFPstrB_NAME(F終了) = "終了"
+            .mcntFPcolBColor(F終了) = Color.LightCoral
+            .mcntFPcolFColor(F終了) = Color.Black
 
-            .mcntFPintF_FUNC(3) = False      '中止
-            .mcntFPstrL_NAME(3) = "F3"
-            .mcntFPstrB_NAME(3) = "中止"
-            .mcntFPcolBColor(3) = Color.LightPink
-            .mcntFPcolFColor(3) = Color.Red
+            .mcntFPintF_FUNC(F中止) = False      '中止
+            .mcntFPstrL_NAME(F中止) = "F3"
+            .mcntFPstrB_NAME(F中止) = "中止"
+            .mcntFPcolBColor(F中止) = Color.LightPink
+            .mcntFPcolFColor(F中止) = Color.Red
 
-            .mcntFPintF_FUNC(5) = False      'フリー
-            .mcntFPstrL_NAME(5) = "F5"
-            .mcntFPstrB_NAME(5) = ""
-            .mcntFPcolBColor(5) = gcolBフリー
-            .mcntFPcolFColor(5) = gcolFフリー
+            .mcntFPintF_FUNC(Fフリー) = False      'フリー
+            .mcntFPstrL_NAME(Fフリー) = "F5"
+            .mcntFPstrB_NAME(Fフリー) = ""
+            .mcntFPcolBColor(Fフリー) = gcolBフリー
+            .mcntFPcolFColor(Fフリー) = gcolFフリー
 
-            .mcntFPintF_FUNC(6) = False      '新規
-            .mcntFPstrL_NAME(6) = "F6"
-            .mcntFPstrB_NAME(6) = "新規"
-            .mcntFPcolBColor(6) = gcolB新規
-            .mcntFPcolFColor(6) = gcolF新規
+            .mcntFPintF_FUNC(F新規) = False      '新規
+            .mcntFPstrL_NAME(F新規) = "F6"
+            .mcntFPstrB_NAME(F新規) = "新規"
+            .mcntFPcolBColor(F新規) = gcolB新規
+            .mcntFPcolFColor(F新規) = gcolF新規
 
-            .mcntFPintF_FUNC(7) = False      '変更
-            .mcntFPstrL_NAME(7) = "F7"
-            .mcntFPstrB_NAME(7) = "変更"
-            .mcntFPcolBColor(7) = gcolB変更
-            .mcntFPcolFColor(7) = gcolF変更
+            .mcntFPintF_FUNC(F変更) = False      '変更
+            .mcntFPstrL_NAME(F変更) = "F7"
+            .mcntFPstrB_NAME(F変更) = "変更"
+            .mcntFPcolBColor(F変更) = gcolB変更
+            .mcntFPcolFColor(F変更) = gcolF変更
 
-            .mcntFPintF_FUNC(8) = False      '削除
-            .mcntFPstrL_NAME(8) = "F8"
-            .mcntFPstrB_NAME(8) = "削除"
-            .mcntFPcolBColor(8) = gcolB削除
-            .mcntFPcolFColor(8) = gcolF削除
+            .mcntFPintF_FUNC(F削除) = False      '削除
+            .mcntFPstrL_NAME(F削除) = "F8"
+            .mcntFPstrB_NAME(F削除) = "削除"
+            .mcntFPcolBColor(F削除) = gcolB削除
+            .mcntFPcolFColor(F削除) = gcolF削除
 
-            .mcntFPintF_FUNC(9) = False      '印刷
-            .mcntFPstrL_NAME(9) = "F9"
-            .mcntFPstrB_NAME(9) = "印刷"
-            .mcntFPcolBColor(9) = gcolB印字
-            .mcntFPcolFColor(9) = gcolF印字
+            .mcntFPintF_FUNC(F印刷) = False      '印刷
+            .mcntFPstrL_NAME(F印刷) = "F9"
+            .mcntFPstrB_NAME(F印刷) = "印刷"
+            .mcntFPcolBColor(F印刷) = gcolB印字
+            .mcntFPcolFColor(F印刷) = gcolF印字
 
             .mcntFPintF_FUNC(F検索) = False      '検索
             .mcntFPstrL_NAME(F検索) = "F11"
