@@ -79,9 +79,6 @@ Public Class frmMT0201
 
     Private Sub frmMT0201_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
-
-        Dim strmsg As String = ""
-
         If gobjCommDB Is Nothing Then
             gobjCommDB = New mclsCommDB
         End If
@@ -968,7 +965,6 @@ Public Class frmMT0201
     End Sub
 
     Private Sub txtHDate_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtHDate.KeyDown
-        Dim strMSG As String = ""
 
         If e.KeyCode = Keys.Home Then
             Call subShowCalendar(sender)
@@ -1296,9 +1292,7 @@ Public Class frmMT0201
     End Sub
     '
     Private Sub mrsMEISAI_EnterEdit(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MEnterEditEventArgs) Handles mrsMEISAI.EnterEdit
-        Dim intMRow As Integer
         Dim strKey As String
-        intMRow = mrsMEISAI.ActiveMRowIndex
         strKey = mrsMEISAI.ActiveCellKey
 
         If strKey = "JAN" Then
@@ -1527,28 +1521,12 @@ Public Class frmMT0201
 
         Dim intMRow As Integer
 
-        Dim intKosu As Integer
-        Dim decIrisuuCell As Decimal = 0
-        Dim decUkin As Decimal
-        Dim decTokatsu As Decimal
-        Dim decDkin As Decimal
-
-        Dim strKubunCell As Integer
         Dim strMsg As String = ""
 
-        Dim decTaKei As Decimal
-
-        Dim lngJAN As Decimal
         Dim strNyuuka As String
 
         intMRow = mrsMEISAI.ActiveMRowIndex
 
-        '計算
-
-        decDkin = 0
-        intKosu = 0
-        lngJAN = 0
-        decTaKei = 0
         strNyuuka = ""
 
         ' Row indexes from gintMaxGYO up are refused and the typed value is cleared.
@@ -2293,7 +2271,6 @@ Public Class frmMT0201
 
     Private Sub sub表示_1伝票()
         'グリッド部表示
-        Dim strMsg As String = ""
 
         If UBound(gudtMeisai) <= gintReadMax Then
             ReDim Preserve gudtMeisai(gintReadMax + 5)
