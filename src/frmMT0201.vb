@@ -469,14 +469,12 @@ Public Class frmMT0201
                 pnlTAIL.BackColor = gcolB新規
                 lbl処理区分.Text = gstr新規処理
                 lbl処理区分.ForeColor = gcolF新規
-                lbl処理区分.Text = gstr新規処理
                 mrsMEISAI.EditType = GrapeCity.Win.ElTabelle.EditType.Normal    '使えるようにする
             Case 処理Mode.変更
                 '画面色指定
                 Me.BackColor = gcolB変更
                 pnlKey.BackColor = gcolB変更
                 pnlTAIL.BackColor = gcolB変更
-                lbl処理区分.Text = gstr新規処理
                 lbl処理区分.ForeColor = gcolF変更
                 lbl処理区分.Text = gstr変更処理
                 mrsMEISAI.EditType = GrapeCity.Win.ElTabelle.EditType.Normal    '使えるようにする
@@ -485,7 +483,6 @@ Public Class frmMT0201
                 Me.BackColor = gcolB削除
                 pnlKey.BackColor = gcolB削除
                 pnlTAIL.BackColor = gcolB削除
-                lbl処理区分.Text = gstr新規処理
                 lbl処理区分.ForeColor = gcolF削除
                 lbl処理区分.Text = gstr削除処理
                 ' In delete mode the grid is read-only. Only F12 removes the slip.
@@ -534,8 +531,6 @@ Public Class frmMT0201
     Private Sub subTANTO_Get(ByVal blnCheck As Boolean)
         Dim blnRtn As Boolean
 
-        Dim lngNoData As Integer
-        lngNoData = -14
         mblnERR_On = True
 
         If mblnChk_Cancel = False Then
@@ -572,7 +567,7 @@ Public Class frmMT0201
                             ' The header goes back to the operator signed in, so a cancelled search
                             ' leaves no unchecked code there.
                             CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
-                            Call fnc検索ByMasterGet(lngNoData)
+                            Call fnc検索ByMasterGet(-14)
                         End If
 
                     End If
@@ -582,7 +577,7 @@ Public Class frmMT0201
                 ''一致しない場合
                 CntHP.mcntHP_NAME(9) = "担当者未登録"
                 mblnERR_On = True
-                Call fnc検索ByMasterGet(lngNoData)
+                Call fnc検索ByMasterGet(-14)
 
             End If
 
@@ -752,9 +747,9 @@ Public Class frmMT0201
             .txtTanto.Tag = KeyCtrl.担当者
             .txtHDate.Tag = KeyCtrl.発注日付
 
-            mctrlKey(CInt(KeyCtrl.店舗)) = .txtTenpo
-            mctrlKey(CInt(KeyCtrl.担当者)) = .txtTanto
-            mctrlKey(CInt(KeyCtrl.発注日付)) = .txtHDate
+            mctrlKey(KeyCtrl.店舗) = .txtTenpo
+            mctrlKey(KeyCtrl.担当者) = .txtTanto
+            mctrlKey(KeyCtrl.発注日付) = .txtHDate
 
         End With
     End Sub
@@ -852,12 +847,10 @@ Public Class frmMT0201
             .AllowUserToAddMRows = False    '行が増えるのを禁止
 
             'クリック位置がJANコード欄内の時、商品画面出力
-            Dim HeddaPosX1 As Integer     'ヘッダー幅保持
             ' The x ranges of the code and supplier columns are measured from the header widths
             ' once, for DoubleClick. For example, a row header of 40 and a code column of 100 give
             ' a code range of 40 to 140. The supplier range starts after columns 1 to 4.
-            HeddaPosX1 = .RowHeaders.GetColumnWidth(0)
-            mintPosX1_mrsJAN = HeddaPosX1
+            mintPosX1_mrsJAN = .RowHeaders.GetColumnWidth(0)     'ヘッダー幅保持
             mintPosX2_mrsJAN = mintPosX1_mrsJAN + .ColumnHeaders(0, 0).Size.Width    'カラム幅を加算
             'クリック位置が仕入先コード欄内の時、仕入先検索画面出力
             mintPosX1_mrsSIIRE = mintPosX2_mrsJAN + .ColumnHeaders(1, 0).Size.Width    'カラム幅を加算
@@ -899,8 +892,8 @@ Public Class frmMT0201
     End Sub
 
     Private Sub subXml_to_項目Data()
-        gudt項目Data(CInt(Kmk.名称)).strName = mXml画面定義.XmlTitle
-        gudt項目Data(CInt(Kmk.発注ﾌｧｲﾙ)).strName = mXml画面定義.XmlMyPrinter
+        gudt項目Data(Kmk.名称).strName = mXml画面定義.XmlTitle
+        gudt項目Data(Kmk.発注ﾌｧｲﾙ).strName = mXml画面定義.XmlMyPrinter
 
         Dim avDataAll() As String
 
@@ -1876,7 +1869,6 @@ Public Class frmMT0201
         intMrs = intMRow + 1
 
         gudtMeisai(intMrs).decKOSU = decKOSU
-        Exit Sub
 
     End Sub
 
