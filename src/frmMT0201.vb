@@ -1140,10 +1140,10 @@ Public Class frmMT0201
     Private Sub txtTenpo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTenpo.KeyDown
         If e.KeyCode = Keys.Home Then
             Dim intMaster As Integer = 3
-            Dim strKey As Long
-            strKey = fnc検索ByMasterGet(intMaster, lblTenpoNM)
-            If -1 < strKey Then
-                txtTenpo.Text = strKey.ToString
+            Dim lngKey As Long
+            lngKey = fnc検索ByMasterGet(intMaster, lblTenpoNM)
+            If -1 < lngKey Then
+                txtTenpo.Text = lngKey.ToString
             Else
                 lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, fncCheck_CInt(txtTenpo.Text))
             End If
@@ -1153,13 +1153,13 @@ Public Class frmMT0201
     End Sub
     Private Sub txtTenpo_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTenpo.DoubleClick, lblTenpoCD.Click
         Dim intMaster As Integer = 3
-        Dim strKey As Long
+        Dim lngKey As Long
 
         If txtTenpo.Enabled = False Then Exit Sub
 
-        strKey = fnc検索ByMasterGet(intMaster, lblTenpoNM)
-        If -1 < strKey Then
-            txtTenpo.Text = strKey.ToString
+        lngKey = fnc検索ByMasterGet(intMaster, lblTenpoNM)
+        If -1 < lngKey Then
+            txtTenpo.Text = lngKey.ToString
             txtTanto.Focus()
         Else
             lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, fncCheck_CInt(txtTenpo.Text))
@@ -1172,10 +1172,10 @@ Public Class frmMT0201
     Private Sub txtTanto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTanto.KeyDown
         If e.KeyCode = Keys.Home Then
             Dim intMaster As Integer = 14
-            Dim strKey As Long
-            strKey = fnc検索ByMasterGet(intMaster, lblTantoNM)
-            If -1 < strKey Then
-                txtTanto.Text = strKey.ToString
+            Dim lngKey As Long
+            lngKey = fnc検索ByMasterGet(intMaster, lblTantoNM)
+            If -1 < lngKey Then
+                txtTanto.Text = lngKey.ToString
             Else
                 lblTantoNM.Text = fncGetNM_MyTable(gdtbTANTO, fncCheck_CInt(txtTanto.Text))
             End If
@@ -1186,13 +1186,13 @@ Public Class frmMT0201
     '
     Private Sub txtTanto_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTanto.DoubleClick, lblTantoCD.Click
         Dim intMaster As Integer = 14
-        Dim strKey As Long
+        Dim lngKey As Long
 
         If txtTanto.Enabled = False Then Exit Sub
 
-        strKey = fnc検索ByMasterGet(intMaster, lblTantoNM)
-        If -1 < strKey Then
-            txtTanto.Text = strKey.ToString
+        lngKey = fnc検索ByMasterGet(intMaster, lblTantoNM)
+        If -1 < lngKey Then
+            txtTanto.Text = lngKey.ToString
             txtHDate.Focus()
         Else
             lblTantoNM.Text = fncGetNM_MyTable(gdtbTANTO, fncCheck_CInt(txtTanto.Text))
@@ -1345,9 +1345,9 @@ Public Class frmMT0201
             Case Keys.Add, Keys.Oemplus           'テンキーの"+"を検出
                 If mrsMEISAI.ActiveCellKey = "JAN" AndAlso 0 < CLng(mrsMEISAI.ActiveCell.Text) Then
                     objFrmEosCode = New frmEosCode
-                    Dim lngRet As Integer = 0
-                    lngRet = objFrmEosCode.GetJanFromEosCode(CLng(mrsMEISAI.ActiveCell.Text), fncCheck_CInt(txtTenpo.Text), 0)
-                    If lngRet = 1 Then      '1件
+                    Dim intRet As Integer = 0
+                    intRet = objFrmEosCode.GetJanFromEosCode(CLng(mrsMEISAI.ActiveCell.Text), fncCheck_CInt(txtTenpo.Text), 0)
+                    If intRet = 1 Then      '1件
                         mrsMEISAI(intMRow, "EOS").Text = "EOSｺｰﾄﾞ: " & mrsMEISAI.ActiveCell.Text
                         mrsMEISAI.ActiveCell.Text = objFrmEosCode.gstrJan
                         mblnEOS = True
@@ -1357,7 +1357,7 @@ Public Class frmMT0201
                         mrsMEISAI.ActiveCellKey = "KOSU"
                         mblnEOS = False
                         e.Handled = True
-                    ElseIf lngRet = 0 Then      'データなし
+                    ElseIf intRet = 0 Then      'データなし
                         Dim strMsg As String = "このＥＯＳコードはありません"
                         Call MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         e.Handled = True
